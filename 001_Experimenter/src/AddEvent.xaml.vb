@@ -88,6 +88,21 @@ Partial Public Class AddEvent
 
     End Sub
 
+    ''' <summary>
+    ''' Each spreadsheet row is an occurrence's start and end date; the rows are saved with Save.
+    ''' </summary>
+    Private Sub cmdImportOccurance_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
+        Dim table = New ExcelLoader().LoadFile()
+        If table Is Nothing Then Exit Sub
+        For Each row As DataRow In table.Rows
+            If Not IsDBNull(row(0)) Then
+                Dim newItm As New Event_Instances With {.isPerpetual = False, .InstanceStartDate = CDate(row(0)), .InstanceEndDate = CDate(row(1))}
+                evnt.Event_Instances.Add(newItm)
+                instances.Add(newItm)
+            End If
+        Next
+    End Sub
+
     Private Sub NewItem()
         Dim newItm As New Event_Instances
         With newItm

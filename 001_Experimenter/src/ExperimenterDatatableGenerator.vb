@@ -7,6 +7,65 @@ Public Class ExperimenterDatatableGenerator
     Public Property InputData As TimeframeRegressionDataSet
 
     ''' <summary>
+    ''' One stepwise regression per outcome of the open file that has figures, on every experiment
+    ''' and the weekdays. The weekday columns are controls, so they are hidden from the output.
+    ''' </summary>
+    Public Sub New()
+        Dim ctx As New ExperimenterEntities(My.Application.ConnectionString)
+        Dim events = ctx.Events.ToList
+        StepwiseRegressions = New List(Of StepwiseRegression)
+        For Each otc In ctx.Outcomes.ToList
+            If otc.Outcome_Data.Any(Function(od) od.OutcomeDate.HasValue) Then
+                Dim dataSet = CreateDataSet(otc, events)
+                InjectDayOfWeek(dataSet)
+                StepwiseRegressions.Add(New StepwiseRegression(dataSet, otc.OutcomeName))
+            End If
+        Next
+        HideStandard()
+    End Sub
+
+    ''' <summary>
+    ''' One computed regression of the outcome on the given events and the weekdays but the
+    ''' reference one, read from the entity objects alone.
+    ''' </summary>
+    Public Sub New(outcome As Outcome, events As List(Of [Event]), day As DayOfWeek)
+        InputData = CreateDataSet(outcome, events)
+        InjectDayOfWeek(InputData, day)
+        Dim analysis As New Accord.Statistics.Analysis.MultipleLinearRegressionAnalysis(InputData.RawDataTable, InputData.Headers(outcome.OutcomeName).ToArray, outcome.OutcomeName, True)
+        analysis.Compute()
+        Regressions = New List(Of Accord.Statistics.Analysis.MultipleLinearRegressionAnalysis) From {analysis}
+    End Sub
+
+    ''' <summary>
+    ''' The outcome's daily figures as the dependent column and one column per experiment holding
+    ''' its occurrences' value (1 when none is set) on each date they cover: the start date alone
+    ''' for a one-day occurrence, up to the last figure's date for a perpetual one.
+    ''' </summary>
+    Private Function CreateDataSet(outcome As Outcome, events As IEnumerable(Of [Event])) As TimeframeRegressionDataSet
+        Dim dataSet As New TimeframeRegressionDataSet
+        For Each od In outcome.Outcome_Data.Where(Function(o) o.OutcomeDate.HasValue)
+            dataSet.AddValue(outcome.OutcomeName, od.OutcomeDate.Value.Date, CDbl(od.OutcomeValue), True)
+        Next
+        For Each evt In events
+            For Each instance In evt.Event_Instances.Where(Function(i) i.InstanceStartDate.HasValue)
+                Dim startDate = instance.InstanceStartDate.Value.Date
+                Dim endDate = If(instance.InstanceEndDate, startDate).Date
+                If instance.isOneDay Then
+                    endDate = startDate
+                ElseIf instance.isPerpetual Then
+                    endDate = dataSet.DateMax
+                End If
+                Dim dte = startDate
+                Do While dte <= endDate
+                    dataSet.AddValue(evt.EventName, dte, If(instance.EventValue, 1), False)
+                    dte = dte.AddDays(1)
+                Loop
+            Next
+        Next
+        Return dataSet
+    End Function
+
+    ''' <summary>
     ''' Sets a value of 1 under the weekday name for each date, except for one reference weekday.
     ''' Wednesday is left out, or Thursday when day is Wednesday. The default -1 is no weekday, so
     ''' Wednesday is then left out.

@@ -53,12 +53,14 @@ Public Class OutputData
     End Sub
 
     Private Sub cmdImport_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmdImport.Click
-        ' The import runs on a task, so the busy flag and the reload go through the Dispatcher to
-        ' the UI thread.
+        ' The import runs on a task, so the busy flag, the import window and the reload go through
+        ' the Dispatcher to the UI thread.
         Dim Task As New Threading.Tasks.Task(Sub()
                                                  Me.Dispatcher.Invoke(Sub() Me.busyindicator.IsBusy = True)
-                                                 Dim imp As New Import(currentOutcome.OutcomeName, ctx, Function(tbl As Outcome_Data) tbl)
-                                                 imp.ShowDialog()
+                                                 Me.Dispatcher.Invoke(Sub()
+                                                                          Dim imp As New Import(currentOutcome.OutcomeName, ctx, Function(tbl As Outcome_Data) tbl)
+                                                                          imp.ShowDialog()
+                                                                      End Sub)
 
                                                  Me.Dispatcher.Invoke(Sub()
                                                                           ' This Clear raises Reset rather than Remove, so the

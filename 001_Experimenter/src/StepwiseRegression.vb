@@ -108,7 +108,7 @@ Public Class StepwiseRegression
                     'the header closest to the maximum should be the one kept
                     excluded = True
                     Dim excludeHeader As String
-                    If (header1 = 0) Then
+                    If (header1 = "0") Then
                         excludeHeader = header2
                     Else
                         excludeHeader = header1
@@ -116,6 +116,8 @@ Public Class StepwiseRegression
                     My.Application.BroadcastMessage(header1 & " and " & header2 & " have exactly the same data. " & excludeHeader & " has been excluded.")
                     ExcludeColumn(excludeHeader)
                     foundExclusion = True
+                    ' The pairs were taken before the exclusion, so the pass starts again.
+                    Exit For
                 End If
 
             Next

@@ -224,6 +224,15 @@ Public Class DayPrediction
     Property Thursday As Double
     Property Friday As Double
     Property Saturday As Double
+
+    ''' <summary>
+    ''' The week's seven figures over a year of 52 weeks.
+    ''' </summary>
+    ReadOnly Property YearlyTotal As Double
+        Get
+            Return (Sunday + Monday + Tuesday + Wednesday + Thursday + Friday + Saturday) * 52
+        End Get
+    End Property
 End Class
 
 Public Class CategoricalDataPoint
