@@ -56,7 +56,7 @@ Public Class RegressionTests
         Assert.False(ds.RawDataTable.Columns.Contains("Undated"))
 
         ' The reference weekday is left out: Wednesday, or Thursday when the day asked for is Wednesday.
-        Assert.Equal({"OneDay", "Perpetual", "AcrossGap", "Monday", "Tuesday", "Thursday", "Friday", "Saturday", "Sunday"}, ds.Headers("Sales"))
+        Assert.Equal({"OneDay", "Perpetual", "AcrossGap", "Monday", "Tuesday", "Friday", "Saturday", "Sunday", "Thursday"}, ds.Headers("Sales"))
         Dim wednesday = New ExperimenterDatatableGenerator(otc, New List(Of [Event]), DayOfWeek.Wednesday).InputData
         Assert.Contains("Wednesday", wednesday.Headers("Sales"))
         Assert.DoesNotContain("Thursday", wednesday.Headers("Sales"))
