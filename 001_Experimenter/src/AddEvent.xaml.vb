@@ -32,11 +32,11 @@ Partial Public Class AddEvent
         ' Commits every pending change in the shared context, including new and removed
         ' occurrences.
         ctx.SaveChanges()
-        CloseTab(Me)
+        Me.CloseTab()
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles cmdCancel.Click
-        CloseTab(Me)
+        Me.CloseTab()
     End Sub
 
     Private Sub cmdDeleteEvent_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles cmdDeleteEvent.Click
@@ -64,7 +64,7 @@ Partial Public Class AddEvent
         ctx.SaveChanges()
 
 
-        CloseTab(Me)
+        Me.CloseTab()
 
     End Sub
 

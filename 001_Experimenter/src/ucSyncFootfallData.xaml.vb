@@ -87,7 +87,7 @@ Public Class ucSyncFootfallData
 
         rcbLocations.Items.Clear()
 
-        For Each loc In locs
+        For Each loc As String In locs
             If loc <> "" Then
                 Dim item As New RadComboBoxItem
                 item.Content = loc
