@@ -5,6 +5,26 @@
 Public Class DataFileTests
     Private Shared ReadOnly Folder As String = Path.GetDirectoryName(GetType(DataFileTests).Assembly.Location)
 
+    ''' <summary>
+    ''' Entity Framework lists every type of the program's assembly, its WPF views included, and Mono
+    ''' has no WPF. The WPF reference assemblies copied beside the tests (wpf/) stand in for it while
+    ''' the types are listed: Mono refuses an assembly marked as a reference assembly, so the mark's
+    ''' name is changed in the loaded copy. No WPF code runs; on Windows the real WPF loads and this
+    ''' is never asked.
+    ''' </summary>
+    Shared Sub New()
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve,
+            Function(sender, args)
+                Dim file = Path.Combine(Folder, "wpf", New Reflection.AssemblyName(args.Name).Name & ".dll")
+                If Not IO.File.Exists(file) Then Return Nothing
+                Dim bytes = IO.File.ReadAllBytes(file)
+                Dim latin1 = Text.Encoding.GetEncoding(28591)
+                Dim mark = latin1.GetString(bytes).IndexOf("ReferenceAssemblyAttribute" & vbNullChar, StringComparison.Ordinal)
+                If mark >= 0 Then bytes(mark) = AscW("X"c)
+                Return Reflection.Assembly.Load(bytes)
+            End Function
+    End Sub
+
     Private Shared Function ConnectionString(file As String) As String
         Return "metadata=res://*/ExperimenterModel.csdl|res://*/ExperimenterModel.ssdl|res://*/ExperimenterModel.msl;provider=System.Data.SQLite;provider connection string='data source=" & """" & file & """" & ";'"
     End Function

@@ -7,7 +7,7 @@ Public Class RegressionTests
         Dim otc As New Outcome With {.OutcomeName = "Sales"}
         For d = 0 To days - 1
             Dim dte = FirstMonday.AddDays(d)
-            If dte <> skip Then otc.Outcome_Data.Add(New Outcome_Data With {.OutcomeDate = dte, .OutcomeValue = figure(dte).ToString})
+            If Not skip.Equals(dte) Then otc.Outcome_Data.Add(New Outcome_Data With {.OutcomeDate = dte, .OutcomeValue = figure(dte).ToString})
         Next
         Return otc
     End Function

@@ -151,7 +151,7 @@ Public Class Application
     Public ReadOnly Property RecentDocuments As List(Of RecentDocument)
         Get
             _recentDocuments = New List(Of RecentDocument)
-            For Each str In My.Settings.RecentDocuments
+            For Each str As String In My.Settings.RecentDocuments
                 _recentDocuments.Add(New RecentDocument(str))
             Next
             Return _recentDocuments

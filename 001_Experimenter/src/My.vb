@@ -3,7 +3,7 @@ Namespace My
     ''' The project's own My module (MyType Custom): the running WPF application and its settings.
     ''' </summary>
     <HideModuleName>
-    Friend Module MyProject
+    Friend Module MyWpfExtension
         Friend ReadOnly Property Application As Application
             Get
                 Return CType(System.Windows.Application.Current, Application)

@@ -107,7 +107,7 @@ Public Class TimeframeRegressionDataSet
         End If
 
         ' With no row for the date, the value is silently dropped.
-        If IsSomething(row) Then
+        If row.IsSomething Then
             row.Item(Header) = value
         End If
     End Sub

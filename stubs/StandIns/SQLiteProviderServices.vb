@@ -8,6 +8,14 @@ Imports System.Data.Entity.Core.Common.CommandTrees
 Imports System.Reflection
 
 Namespace StandIns
+    ''' <summary>
+    ''' Named by the program's App.config (codeConfigurationType), so Entity Framework looks for no
+    ''' configuration among the program's own types, which under Mono include WPF types it can't load.
+    ''' </summary>
+    Public Class SQLiteConfiguration
+        Inherits System.Data.Entity.DbConfiguration
+    End Class
+
     Public NotInheritable Class SQLiteProviderServices
         Inherits DbProviderServices
 
