@@ -157,7 +157,6 @@ Public Class StepwiseRegression
 
                 columns.Add(selectColumns(i))
             Next
-            ' Only regressions added up to this point are computed in the loop below.
             Dim mlra As New MultipleLinearRegressionAnalysis(RawDataSet.RawDataTable, columns.ToArray, DependentVariable, True)
             Regressions.Add(mlra)
             My.Application.RegressionLog.Add(mlra)
@@ -177,12 +176,13 @@ Public Class StepwiseRegression
             Next
         Next
 
-        ' The combined regression is built only when at least two distinct columns were
-        ' significant.
+        ' The combined regression is built and computed only when at least two distinct columns
+        ' were significant.
         If signficantColumns.Count > 1 Then
             'Create one more regression object from the significant columns.
             My.Application.BroadcastMessage("Performing tests on remaining significant columns.")
             Regressions.Add(New MultipleLinearRegressionAnalysis(RawDataSet.RawDataTable, signficantColumns.ToArray, DependentVariable, True))
+            Regressions.Last.Compute()
         End If
     End Sub
 
