@@ -38,6 +38,9 @@ Public Class RegressionTests
     Public Sub DataSetMarksOccurrencesOnlyOnDatesWithFigures()
         Dim gap = FirstMonday.AddDays(3)
         Dim otc = MakeOutcome(14, Function(dte) dte.Day, gap)
+        ' A figure cleared in the grid ("") or never given (Nothing) is skipped like one with no date.
+        otc.Outcome_Data.Add(New Outcome_Data With {.OutcomeDate = FirstMonday.AddDays(14), .OutcomeValue = ""})
+        otc.Outcome_Data.Add(New Outcome_Data With {.OutcomeDate = FirstMonday.AddDays(15)})
         Dim events As New List(Of [Event]) From {
             MakeEvent("OneDay", New Event_Instances With {.InstanceStartDate = FirstMonday.AddDays(1), .InstanceEndDate = FirstMonday.AddDays(5), .isOneDay = True}),
             MakeEvent("Perpetual", New Event_Instances With {.InstanceStartDate = FirstMonday.AddDays(10), .InstanceEndDate = FirstMonday.AddDays(10), .isPerpetual = True, .EventValue = 5}),
@@ -48,6 +51,8 @@ Public Class RegressionTests
 
         Assert.Equal(13, ds.Dates.Count)
         Assert.DoesNotContain(gap, ds.Dates)
+        Assert.DoesNotContain(FirstMonday.AddDays(14), ds.Dates)
+        Assert.DoesNotContain(FirstMonday.AddDays(15), ds.Dates)
         Dim marked = Function(col As String) ds.Dates.Where(Function(d, i) ds.ColumnValues(col)(i) <> 0).ToList
         Assert.Equal({FirstMonday.AddDays(1)}, marked("OneDay"))
         Assert.Equal({10, 11, 12, 13}.Select(Function(d) FirstMonday.AddDays(d)), marked("Perpetual"))

@@ -43,7 +43,7 @@ Public Class ExperimenterDatatableGenerator
     ''' </summary>
     Private Function CreateDataSet(outcome As Outcome, events As IEnumerable(Of [Event])) As TimeframeRegressionDataSet
         Dim dataSet As New TimeframeRegressionDataSet
-        For Each od In outcome.Outcome_Data.Where(Function(o) o.OutcomeDate.HasValue)
+        For Each od In outcome.Outcome_Data.Where(Function(o) o.OutcomeDate.HasValue AndAlso IsNumeric(o.OutcomeValue))
             dataSet.AddValue(outcome.OutcomeName, od.OutcomeDate.Value.Date, CDbl(od.OutcomeValue), True)
         Next
         For Each evt In events
