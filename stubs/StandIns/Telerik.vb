@@ -92,6 +92,17 @@ Namespace Telerik.Windows.Controls
     ''' <summary>A tab control whose tabs are RadDocumentPane items (each one's Parent is the group).</summary>
     Public Class RadPaneGroup
         Inherits TabControl
+
+        ''' <summary>
+        ''' Raised for the group's own tab changes only; the routed SelectionChanged also bubbles
+        ''' up from every grid, list and combo box inside a tab.
+        ''' </summary>
+        Public Shadows Event SelectionChanged As SelectionChangedEventHandler
+
+        Protected Overrides Sub OnSelectionChanged(e As SelectionChangedEventArgs)
+            MyBase.OnSelectionChanged(e)
+            RaiseEvent SelectionChanged(Me, e)
+        End Sub
     End Class
 
     ''' <summary>
