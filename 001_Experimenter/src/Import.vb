@@ -29,7 +29,7 @@ Public Class Import
             For Each row As DataRow In table.Rows
                 If Not IsDBNull(row(0)) Then
                     Dim theDate = CDate(row(0))
-                    If Not outcome.Outcome_Data.Any(Function(od) od.OutcomeDate = theDate) Then
+                    If Not (From od In outcome.Outcome_Data Where od.OutcomeDate = theDate).Any Then
                         Dim tmp = transform(New Outcome_Data With {.OutcomeDate = theDate, .OutcomeValue = CDbl(row(1))})
                         outcome.Outcome_Data.Add(tmp)
                         ctx.Outcome_Data.Add(tmp)
