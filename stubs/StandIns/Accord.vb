@@ -7,7 +7,7 @@ Imports MathNet.Numerics.Distributions
 
 Namespace Accord.Math
 
-    Public NotInheritable Class MatrixAlgebra
+    Friend NotInheritable Class MatrixAlgebra
         Private Sub New()
         End Sub
 
@@ -38,7 +38,7 @@ Namespace Accord.Statistics.Models.Regression
     ''' columns share their effect instead of making the fit fail. R² is measured about the mean
     ''' when centered (a model with an intercept), else about zero.
     ''' </summary>
-    Public Class MultipleLinearRegression
+    Friend Class MultipleLinearRegression
         Public ReadOnly Property Coefficients As Double()
         Public ReadOnly Property StandardErrors As Double()
         Public ReadOnly Property DegreesOfFreedom As Integer
