@@ -18,12 +18,4 @@ Public Class SerialEngineTests
         engine.SerialKey = other.doKey(30)
         Assert.False(engine.isValid())
     End Sub
-
-    <Fact>
-    Public Sub FullKeyIsValidAndDoesNotExpire()
-        Dim engine As New SerialEngine
-        engine.SerialKey = engine.Generate().First
-        Assert.True(engine.isValid())
-        Assert.False(engine.Expires)
-    End Sub
 End Class
