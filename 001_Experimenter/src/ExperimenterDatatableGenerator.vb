@@ -15,7 +15,7 @@ Public Class ExperimenterDatatableGenerator
         Dim events = ctx.Events.ToList
         StepwiseRegressions = New List(Of StepwiseRegression)
         For Each otc In ctx.Outcomes.ToList
-            If otc.Outcome_Data.Any(Function(od) od.OutcomeDate.HasValue) Then
+            If otc.Outcome_Data.Any(Function(od) od.OutcomeDate.HasValue AndAlso IsNumeric(od.OutcomeValue)) Then
                 Dim dataSet = CreateDataSet(otc, events)
                 InjectDayOfWeek(dataSet)
                 StepwiseRegressions.Add(New StepwiseRegression(dataSet, otc.OutcomeName))
