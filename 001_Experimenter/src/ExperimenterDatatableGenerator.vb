@@ -15,7 +15,7 @@ Public Class ExperimenterDatatableGenerator
         Dim events = ctx.Events.ToList
         StepwiseRegressions = New List(Of StepwiseRegression)
         For Each otc In ctx.Outcomes.ToList
-            If otc.Outcome_Data.Any(Function(od) od.OutcomeDate.HasValue AndAlso IsNumeric(od.OutcomeValue)) Then
+            If otc.Outcome_Data.Any(AddressOf IsFigure) Then
                 Dim dataSet = CreateDataSet(otc, events)
                 InjectDayOfWeek(dataSet)
                 StepwiseRegressions.Add(New StepwiseRegression(dataSet, otc.OutcomeName))
@@ -37,13 +37,20 @@ Public Class ExperimenterDatatableGenerator
     End Sub
 
     ''' <summary>
+    ''' A row that counts as a daily figure: it has a date and its value is a number.
+    ''' </summary>
+    Private Shared Function IsFigure(od As Outcome_Data) As Boolean
+        Return od.OutcomeDate.HasValue AndAlso IsNumeric(od.OutcomeValue)
+    End Function
+
+    ''' <summary>
     ''' The outcome's daily figures as the dependent column and one column per experiment holding
     ''' its occurrences' value (1 when none is set) on each date they cover: the start date alone
     ''' for a one-day occurrence, up to the last figure's date for a perpetual one.
     ''' </summary>
     Private Function CreateDataSet(outcome As Outcome, events As IEnumerable(Of [Event])) As TimeframeRegressionDataSet
         Dim dataSet As New TimeframeRegressionDataSet
-        For Each od In outcome.Outcome_Data.Where(Function(o) o.OutcomeDate.HasValue AndAlso IsNumeric(o.OutcomeValue))
+        For Each od In outcome.Outcome_Data.Where(AddressOf IsFigure)
             dataSet.AddValue(outcome.OutcomeName, od.OutcomeDate.Value.Date, CDbl(od.OutcomeValue), True)
         Next
         For Each evt In events
