@@ -72,8 +72,10 @@ Public Class ReportingEngine
             pageContent = New PageContent
             page = New FixedPage With {.Width = PageWidth, .Height = PageHeight}
 
-            ' Lays out every element first so ActualHeight is valid when fitting.
+            ' Lays out every element first so ActualHeight is valid when fitting. An element placed by
+            ' an earlier read still sits in that read's template, so it is taken out first.
             For Each renderUserControl In ReportElements
+                If TypeOf renderUserControl.Parent Is Panel Then CType(renderUserControl.Parent, Panel).Children.Remove(renderUserControl)
                 DoRender(renderUserControl)
             Next
 
