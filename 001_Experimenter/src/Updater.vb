@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Reflection
 Imports System.Timers
 Public Class Updater
-    Dim isUpdating As Boolean = False
+    Shared isUpdating As Boolean = False
     Public Sub New()
         Dim updatetimer As New Timer
         AddHandler updatetimer.Elapsed, AddressOf SearchUpdate
@@ -35,10 +35,15 @@ Public Class Updater
             wbc.DownloadFileAsync(New Uri("http://www.vendor.example/update/experimenter.zip"), path)
             AddHandler wbc.DownloadFileCompleted, AddressOf RunUpdate
         Catch ex As Exception
-
+            isUpdating = False
         End Try
     End Sub
-    Private Shared Sub RunUpdate()
+    Private Shared Sub RunUpdate(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        ' A failed or cancelled download leaves no whole zip, so the next check tries again.
+        If e.Error IsNot Nothing Or e.Cancelled Then
+            isUpdating = False
+            Return
+        End If
         Process.Start(My.Application.Path & "\FootfallUpdater.exe", "--p=" & My.Application.ProcessID & " --z=experimenterupdate.zip --e=""Experimenter.exe""")
     End Sub
 End Class
