@@ -16,7 +16,7 @@ Public Class ucSyncFootfallData
     Private Sub Sync()
         ' Ask the server for data
         Dim wc As New System.Net.WebClient
-        Dim res = wc.DownloadString("http://footfall.example/GetCounterData.php?username=" & txtUsername.Text & "&password=" & txtPassword.Password & "&location=" & CType(rcbLocations.SelectedItem, RadComboBoxItem).Content)
+        Dim res = wc.DownloadString("http://footfall.example/GetCounterData.php?username=" & Uri.EscapeDataString(txtUsername.Text) & "&password=" & Uri.EscapeDataString(txtPassword.Password) & "&location=" & Uri.EscapeDataString(CType(rcbLocations.SelectedItem, RadComboBoxItem).Content))
         Dim lines = res.Split(vbLf)
         Dim DB = New ExperimenterEntities(My.Application.ConnectionString)
 
@@ -82,7 +82,7 @@ Public Class ucSyncFootfallData
 
     Private Sub rcbLocations_DropDownOpened(sender As System.Object, e As System.EventArgs) Handles rcbLocations.DropDownOpened
         Dim wc As New System.Net.WebClient
-        Dim res = wc.DownloadString("http://footfall.example/GetCounterLocations.php?username=" & txtUsername.Text & "&password=" & txtPassword.Password)
+        Dim res = wc.DownloadString("http://footfall.example/GetCounterLocations.php?username=" & Uri.EscapeDataString(txtUsername.Text) & "&password=" & Uri.EscapeDataString(txtPassword.Password))
         Dim locs = res.Split(vbLf)
 
         rcbLocations.Items.Clear()
