@@ -62,6 +62,10 @@ Public Class ucSyncFootfallData
     End Sub
 
     Private Sub cmdSync_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles cmdSync.Click
+        If rcbLocations.SelectedItem Is Nothing Then
+            MessageBox.Show("Choose a location before you sync.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            Exit Sub
+        End If
         Sync()
         My.Settings.Save()
         Me.CloseTab()

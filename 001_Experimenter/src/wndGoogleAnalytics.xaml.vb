@@ -38,6 +38,10 @@ Public Class wndGoogleAnalytics
     Event ImportedData()
 
     Private Sub cmdSync_Click(sender As Object, e As RoutedEventArgs) Handles cmdSync.Click
+        If currentProfile Is Nothing Then
+            MessageBox.Show("Choose a profile before you sync.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            Exit Sub
+        End If
         If chkDirectTraffic.IsChecked = True Then
             ' Rows come back as date, medium, value, so the value sits at index 2 and the filter
             ' compares the medium at index 1.
