@@ -131,13 +131,13 @@ Public Class wndCalculateROI
                 roi = result
             End If
             Dim roitxt As String
-            ' The first matching case wins. A value above 1 is a gain per dollar. A value in (-1,
-            ' 1] is turned into cost per unit, so 0.25 gives "spend $4". Anything at or below -1
+            ' The first matching case wins. A value above 1 is a gain per dollar. A value in (0,
+            ' 1] is turned into cost per unit, so 0.25 gives "spend $4". Anything at or below 0
             ' falls to the third case.
             Select Case roi
                 Case Is > 1
                     roitxt = "or an additonal " & Math.Round(roi, 2) & " " & currentOutcome.OutcomeName & " for every dollar spent."
-                Case Is > -1
+                Case Is > 0
                     roitxt = "or spend $" & Math.Round(1 / roi, 2) & " to gain one " & currentOutcome.OutcomeName
                 Case Is < 1
                     roitxt = "or " & Math.Round(roi, 2) * -1 & " less " & currentOutcome.OutcomeName & " for every dollar spent."
