@@ -122,7 +122,7 @@ Public Class Application
 
     Public Sub NewFile()
         Dim d As New SaveFileDialog
-        d.DefaultExt = ".exp"
+        d.DefaultExt = ".epr"
         d.Filter = "Experimenter Data File|*.epr"
         If d.ShowDialog = True Then
             File.Copy(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location) & "\blankDB\bdb", d.FileName, True)
