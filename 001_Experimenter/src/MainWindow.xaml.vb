@@ -5,11 +5,13 @@ Imports System.Windows.Data
 Imports Telerik.Windows.Controls
 
 Class MainWindow
+    Dim listFollowsTabs As Boolean = False
 
     Public Sub OutcomeButtons()
         ' The list is rebuilt with a fresh context on every tab switch, as well as on each file
-        ' load.
-        AddHandler DocumentHost.SelectionChanged, Sub() Populatelbv()
+        ' load. The tab handler is added on the first load only.
+        If Not listFollowsTabs Then AddHandler DocumentHost.SelectionChanged, Sub() Populatelbv()
+        listFollowsTabs = True
         Populatelbv()
     End Sub
 
