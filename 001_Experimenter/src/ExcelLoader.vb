@@ -31,12 +31,15 @@ Public Class ExcelLoader
         ' connection itself.
         Dim oleda = New OleDbDataAdapter("select * from [" & GetExcelSheetNames(path)(0) & "]", oledbConn)
         oleda.Fill(dt)
+        oleda.Dispose()
+        cmd.Dispose()
+        oledbConn.Dispose()
         Return dt
     End Function
 
     ''' <summary>
-    ''' Returns Nothing if the schema table is missing or any exception occurs. The connection and
-    ''' schema table are released in every case.
+    ''' Returns Nothing if the schema table is missing; an exception reaches the caller. The
+    ''' connection and schema table are released in every case.
     ''' </summary>
     Private Function GetExcelSheetNames(ByVal excelFile As String) As String()
         Dim objConn As OleDbConnection = Nothing
@@ -61,7 +64,7 @@ Public Class ExcelLoader
 
             Return excelSheets
         Catch ex As Exception
-            Return Nothing
+            Throw
         Finally
             If objConn IsNot Nothing Then
                 objConn.Close()
