@@ -35,5 +35,6 @@ Public Class CSVToOutcome
 
         ' Runs even after a parse error, so rows read before the bad line are still saved.
         db.SaveChanges()
+        db.Dispose()
     End Sub
 End Class

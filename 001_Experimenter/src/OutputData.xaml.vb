@@ -96,6 +96,7 @@ Public Class OutputData
         Next
 
         db.SaveChanges()
+        db.Dispose()
 
         Me.CloseTab
     End Sub
