@@ -31,7 +31,7 @@ Public Class ucPrediction
         Next
 
         vm.SelectedExperiments = items
-        vm.Addactive()
+        vm.AddActive()
     End Sub
 
     Private Sub cmdRemove_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmdRemove.Click
@@ -47,35 +47,35 @@ Public Class ucPrediction
         Next
 
         vm.SelectedActiveExperiments = items
-        vm.removeactive()
+        vm.RemoveActive()
     End Sub
 
     Private Sub cmdSav_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmdSav.Click
-        vm.savechanges
-        CloseTab
+        vm.SaveChanges()
+        Me.CloseTab()
     End Sub
 
-    private sub cmdCancel_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmdCancel.Click
-        closetab
-    end sub
+    Private Sub cmdCancel_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmdCancel.Click
+        Me.CloseTab()
+    End Sub
 
     ''' <summary>
     ''' A double-click moves the whole current selection, not only the clicked row.
     ''' </summary>
     Private Sub lvIncluded_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs) Handles lvIncluded.MouseDoubleClick
-        remove
+        Remove()
     End Sub
 
     Private Sub lvItems_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs) Handles lvItems.MouseDoubleClick
-        include
+        Include()
     End Sub
 
     Private Sub cmdDelete_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmdDelete.Click
-        Me.ctx.Predictions.Remove(me.entity)
+        Me.ctx.Predictions.Remove(Me.entity)
         ' The prediction is removed on the shared context, so this save also commits any other
         ' pending changes in it.
         Me.ctx.SaveChanges()
 
-        Me.closetab
+        Me.CloseTab()
     End Sub
 End Class
