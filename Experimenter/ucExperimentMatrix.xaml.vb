@@ -11,20 +11,19 @@ Public Class ucExperimentMatrix
         My.Application.CurrentMasterRegression = New ExperimenterDatatableGenerator
 
         With My.Application.CurrentMasterRegression
-            Dim dv As DataView = .RegressionOutput.AsDataView
             Me.rgvResult.ItemsSource = .RegressionOutput
 
             ' Columns are rebuilt from the table on every refresh; without clearing, each call
             ' would append a duplicate set.
             rgvResult.Columns.Clear()
-            For Each prin As DataColumn In .RegressionOutput.Columns
+            For Each col As DataColumn In .RegressionOutput.Columns
 
                 Dim c As New Telerik.Windows.Controls.GridViewDataColumn
                 ' Only the Experiment name column stays left-aligned.
-                If prin.ColumnName <> "Experiment" Then
+                If col.ColumnName <> "Experiment" Then
                     c.TextAlignment = TextAlignment.Right
                 End If
-                c.DataMemberBinding = New Binding() With {.Path = New PropertyPath(prin.ColumnName)}
+                c.DataMemberBinding = New Binding() With {.Path = New PropertyPath(col.ColumnName)}
                 rgvResult.Columns.Add(c)
 
             Next
