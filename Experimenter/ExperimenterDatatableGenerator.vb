@@ -78,15 +78,15 @@ Public Class ExperimenterDatatableGenerator
     ''' Wednesday is then left out.
     ''' </summary>
     Private Sub InjectDayOfWeek(DataSet As TimeframeRegressionDataSet, Optional day As DayOfWeek = -1)
-        Dim injectdow As System.DayOfWeek
+        Dim referenceDay As System.DayOfWeek
         If day = DayOfWeek.Wednesday Then
-            injectdow = DayOfWeek.Thursday
+            referenceDay = DayOfWeek.Thursday
         Else
-            injectdow = DayOfWeek.Wednesday
+            referenceDay = DayOfWeek.Wednesday
         End If
 
         For Each dte In DataSet.Dates
-            If dte.DayOfWeek <> injectdow Then
+            If dte.DayOfWeek <> referenceDay Then
                 DataSet.AddValue(dte.DayOfWeek.Name, dte, 1, False)
             End If
         Next
