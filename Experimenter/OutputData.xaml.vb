@@ -82,7 +82,7 @@ Public Class OutputData
     Private Sub cmdDelete_Click(sender As Object, e As Windows.RoutedEventArgs) Handles cmdDelete.Click
         ' This uses a separate context, so unsaved edits in the shared context are not part of
         ' this delete.
-        Dim db As New ExperimenterEntities(CStr(My.Application.ConnectionString))
+        Dim db As New ExperimenterEntities(My.Application.ConnectionString)
 
         For Each item In (From tbl In db.Outcome_Data Where tbl.OutcomeID = currentOutcome.OutcomeID)
             db.Outcome_Data.Remove(item)

@@ -18,7 +18,7 @@ Public Class PopulatingDataTable
 
         ' Set value
         ' First find the row from the column
-        Dim foundRows = Me.Select(PrimaryKeyColumn.ToString & "= '" & primaryKeyValue.ToString.Replace("'", "''") & "'")
+        Dim foundRows = Me.Select(PrimaryKeyColumn & "= '" & primaryKeyValue.Replace("'", "''") & "'")
 
         ' if no primary key row yet, make one
         Dim thisRow As DataRow

@@ -92,7 +92,7 @@ Public Class TimeframeRegressionDataSet
         End If
         ' The row is found by matching the date's text, so lookups depend on recordDate formatting
         ' the same way each time.
-        Dim rows = RawDataTable.Select(Me.dateColumnName.ToString & "= '" & recordDate.ToString & "'")
+        Dim rows = RawDataTable.Select(Me.dateColumnName & "= '" & recordDate.ToString & "'")
         If rows.Count = 0 Then
             ' Only dependent values create rows. A dependent value has to be added for a date
             ' before any other value for that date will be kept.

@@ -15,7 +15,7 @@ Public Class ucPredictionViewModel
         End Get
     End Property
     Private Sub NotifyPropertyChanged(ByVal propertyName As String)
-        RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs(propertyName.ToString))
+        RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs(propertyName))
     End Sub
 
     Public Event PropertyChanged(sender As Object, e As System.ComponentModel.PropertyChangedEventArgs) Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
@@ -51,7 +51,7 @@ Public Class ucPredictionViewModel
                 _experimentList = ctx.Events.OrderBy(Function(tbl) tbl.EventName).ToObservableCollection
             End If
             ' Only the first match is removed for each active event.
-            For Each tbl In ActiveExperimentList.Select(Function(t) t)
+            For Each tbl In ActiveExperimentList
                 Dim items = _experimentList.Where(Function(tbla) tbla.EventID = tbl.EventID)
                 If items.Count > 0 Then
                     _experimentList.Remove(items.First)

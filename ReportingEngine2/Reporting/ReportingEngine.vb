@@ -119,8 +119,8 @@ Public Class ReportingEngine
 
     Public Sub DoRender(uc As FrameworkElement)
         ' An unbounded size lets the element report its natural height.
-        DirectCast(uc, FrameworkElement).Measure(New Size(Double.MaxValue, Double.MaxValue))
-        DirectCast(uc, FrameworkElement).Arrange(New Rect(New Point(0, 0), uc.DesiredSize))
+        uc.Measure(New Size(Double.MaxValue, Double.MaxValue))
+        uc.Arrange(New Rect(New Point(0, 0), uc.DesiredSize))
         uc.UpdateLayout()
     End Sub
 
