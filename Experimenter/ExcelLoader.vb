@@ -25,14 +25,12 @@ Public Class ExcelLoader
 
     Public Function LoadFile(path As String) As Data.DataTable
         Dim oledbConn As New OleDbConnection(connString(path))
-        Dim cmd As New OleDbCommand
         Dim dt As New DataTable
         ' Only the first sheet in the provider's schema list is read. Fill opens and closes the
         ' connection itself.
         Dim oleda = New OleDbDataAdapter("select * from [" & GetExcelSheetNames(path)(0) & "]", oledbConn)
         oleda.Fill(dt)
         oleda.Dispose()
-        cmd.Dispose()
         oledbConn.Dispose()
         Return dt
     End Function

@@ -87,7 +87,6 @@ Class MainWindow
                 newtabItem.Content = ucOutput
 
             Case DataObject.CategoryName.Predictions
-                Dim prd As Prediction = selected.Entity
                 Dim ucP As New ucPrediction(selected.Entity, selected.ctx)
                 newtabItem.Content = ucP
         End Select
