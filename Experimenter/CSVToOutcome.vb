@@ -1,7 +1,7 @@
 Public Class CSVToOutcome
     Public Sub New(csvData As String, OutcomeName As String)
         ' Each line is expected as "date,value"; empty lines are skipped.
-        Dim s = csvData.Split(Chr(10))
+        Dim s = csvData.Split(vbLf)
         Dim db As New ExperimenterEntities(My.Application.ConnectionString)
         Dim Outcome As Outcome
         Dim checkOutcome = From tbl In db.Outcomes Where tbl.OutcomeName = OutcomeName

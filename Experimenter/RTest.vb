@@ -24,7 +24,7 @@ Public Class RTest
                     DataSet.AddValue(dt.DayOfWeek.Name, dt, 1, False)
                 End If
             Else
-                If dt.DayOfWeek < 6 Then DataSet.AddValue(dt.DayOfWeek.Name, dt, 1, False)
+                If dt.DayOfWeek < DayOfWeek.Saturday Then DataSet.AddValue(dt.DayOfWeek.Name, dt, 1, False)
             End If
         Next
     End Sub
